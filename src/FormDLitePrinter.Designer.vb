@@ -174,7 +174,7 @@ Partial Class FormDLitePrinter
         ' OpenFileDialog1
         ' 
         OpenFileDialog1.DefaultExt = "zip"
-        OpenFileDialog1.Filter = "電子申請ファイル|*.zip;*.xml)"
+        OpenFileDialog1.Filter = "電子申請ファイル|*.zip;*.xml"
         OpenFileDialog1.Title = "ファイル選択"
         ' 
         ' PrintDocument1

@@ -149,7 +149,7 @@ Public Class FormDLitePrinter
             _InputFilePath = value
             _InputFilePath = _InputFilePath.Replace("/", "\")
             InputFileName = IO.Path.GetFileName(_InputFilePath)
-            InputFileDir = IO.Path.GetDirectoryName(_InputFilePath)
+            InputFileDir = If(_InputFilePath = "", "", IO.Path.GetDirectoryName(_InputFilePath))
             ' Setting the text raises TextChanged, which sets this property again. The second pass
             ' writes the same text, so no further event fires.
             TextBoxFileName.Text = _InputFilePath
@@ -249,12 +249,14 @@ Public Class FormDLitePrinter
     ''' <summary>
     ''' PrintPreviewDialog1 is reused, so the toolbar is patched only once. Controls(1) is taken as
     ''' the ToolStrip and Items(0) as its built-in print button. That button is swapped for one
-    ''' raising print_click, so a printer is chosen before printing.
+    ''' raising print_click, so a printer is chosen before printing. A toolbar that is not a
+    ''' ToolStrip (Mono's) is left as it is.
     ''' </summary>
     Private Sub PrintPreviewDialog1_Load(sender As Object, e As EventArgs) Handles PrintPreviewDialog1.Load
         If Not print_toolbar_flg Then
             print_toolbar_flg = True
-            Dim toolstrp As ToolStrip = DirectCast(PrintPreviewDialog1.Controls(1), ToolStrip)
+            Dim toolstrp As ToolStrip = TryCast(PrintPreviewDialog1.Controls(1), ToolStrip)
+            If toolstrp Is Nothing Then Exit Sub
 
             Dim imge As Image = toolstrp.Items(0).Image
             toolstrp.Items.RemoveAt(0)
@@ -388,6 +390,8 @@ Public Class FormDLitePrinter
         Dim model As New FormModel()
         model.ShowDialog(Me)
         model.Dispose()
+        ' FormModel rewrote SouchiUnit.xml; the units print from the reloaded file.
+        LoadSouchiUnitXML()
     End Sub
 
     Private Sub ButtonExit_Click(sender As Object, e As EventArgs) Handles ButtonExit.Click
@@ -1655,13 +1659,14 @@ Public Class FormDLitePrinter
             PrintedSekkeisho2 = True
         End If
 
-        ' All section flags are cleared after the last section, so a following Print() from the
-        ' preview starts again with the application form. HasMorePages stays False, so the
-        ' document ends here.
+        ' All section flags and the transmitter index are cleared after the last section, so a
+        ' following Print() from the preview starts again with the application form and the
+        ' first transmitter. HasMorePages stays False, so the document ends here.
         PrintedShinseisho = False
         PrintedJikousho = False
         PrintedSekkeisho1 = False
         PrintedSekkeisho2 = False
+        PrintedSoutch = 0
 
     End Sub
 

@@ -50,26 +50,6 @@ Public Class FormModel
             ' UnitNo must be unique; a duplicate entered in the grid raises a constraint error,
             ' which DataGridView1_DataError reports.
             DataTable1.Columns(0).Unique = True
-            BindingSource1.DataSource = DataTable1
-            BindingNavigator1.BindingSource = BindingSource1
-            DataGridView1.DataSource = BindingSource1
-            DataGridView1.AutoGenerateColumns = True
-
-            ' Columns are looked up by name, so they must already exist from binding to
-            ' DataTable1.
-            DataGridView1.Columns.Item(itemName(0)).Width = colSize(0)
-            DataGridView1.Columns.Item(itemName(1)).Width = colSize(1)
-            DataGridView1.Columns.Item(itemName(2)).Width = colSize(2)
-            Dim totalWidth As Integer
-            With DataGridView1
-                For Each col As DataGridViewColumn In .Columns
-                    ' Each column adds 15 pixels of margin, e.g. 60 + 200 + 250 + 3 × 15 = 555.
-                    totalWidth = totalWidth + col.Width + 15
-                Next
-                .Size = New Size(totalWidth, .Size.Height)
-            End With
-            Me.ClientSize = New Size(totalWidth, Me.ClientSize.Height)
-
             xmlDoc.Load(xmlFileName)
             rootElement = xmlDoc.DocumentElement
             LicenseElementList = rootElement.SelectNodes(ConstLicense)
@@ -91,6 +71,26 @@ Public Class FormModel
                     Exit For
                 End If
             Next
+
+            BindingSource1.DataSource = DataTable1
+            BindingNavigator1.BindingSource = BindingSource1
+            DataGridView1.DataSource = BindingSource1
+            DataGridView1.AutoGenerateColumns = True
+
+            ' Columns are looked up by name, so they must already exist from binding to
+            ' DataTable1.
+            DataGridView1.Columns.Item(itemName(0)).Width = colSize(0)
+            DataGridView1.Columns.Item(itemName(1)).Width = colSize(1)
+            DataGridView1.Columns.Item(itemName(2)).Width = colSize(2)
+            Dim totalWidth As Integer
+            With DataGridView1
+                For Each col As DataGridViewColumn In .Columns
+                    ' Each column adds 15 pixels of margin, e.g. 60 + 200 + 250 + 3 × 15 = 555.
+                    totalWidth = totalWidth + col.Width + 15
+                Next
+                .Size = New Size(totalWidth, .Size.Height)
+            End With
+            Me.ClientSize = New Size(totalWidth, Me.ClientSize.Height)
 
         Catch ex As Exception
             MessageBox.Show("エラー　発生")
@@ -117,7 +117,7 @@ Public Class FormModel
 
         For Each row As DataRow In DataTable1.Rows
             ' Rows with an empty unit number are not written.
-            If row.Item(itemName(0)) <> "" Then
+            If row.Item(itemName(0)).ToString() <> "" Then
                 Dim Unitel As XmlElement = xmlDoc.CreateElement(ConstUnit)
                 Unitel.SetAttribute(ConstId, row.Item(itemName(0)))
                 LicenseElement.AppendChild(Unitel)
@@ -125,7 +125,7 @@ Public Class FormModel
                 ' column names, matching what Load reads.
                 For i As Integer = 1 To itemName.Count - 1
                     Dim el As XmlElement = xmlDoc.CreateElement(itemName(i))
-                    el.InnerText = row.Item(itemName(i))
+                    el.InnerText = row.Item(itemName(i)).ToString()
                     Unitel.AppendChild(el)
                 Next
             End If

@@ -1,0 +1,75 @@
+''' <summary>Jobs 3, 4 and 5: a typed path read on プレビュー, the form of each 手続ID, and printing.</summary>
+Public Class PreviewTests
+    Implements IDisposable
+
+    Private ReadOnly form As FormDLitePrinter = StartMainForm()
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        form.Close()
+    End Sub
+
+    <Theory>
+    <InlineData("d052.xml", "アマチュア局の再免許申請", "関ア第654321号", "JR1YYY")>
+    <InlineData("d055.xml", "アマチュア局の廃止届", "近ア第111111号", "JL3XXX")>
+    Public Sub OnePageFormsFillTheBoxes(file As String, procedure As String, licence As String, callsign As String)
+        Assert.Empty(Preview(form, DataFile(file)))
+        Assert.Equal({procedure, licence, callsign}, {form.TextBoxApplication.Text, form.TextBoxLicense.Text, form.TextBoxCallsign.Text})
+        Dim pages = PreviewPages(form)
+        Assert.Single(pages)
+        Assert.True(Pixels(pages(0), Color.Black) > 0)
+    End Sub
+
+    <Fact>
+    Public Sub OpeningFormRunsOverPagesWithTheTransmittersInBlue()
+        Assert.Empty(Preview(form, DataFile("d051.xml")))
+        Assert.Equal("関ア第123456号", form.TextBoxLicense.Text)
+        Dim pages = PreviewPages(form)
+        Assert.Equal(2, pages.Length)
+        ' The 技適 data of both transmitters come from GitekiCode.XML and print in blue after the
+        ' application form and 無線局事項書 of page 1; design sheet 2 closes page 2.
+        Assert.Equal(0, Pixels(pages(0), Color.Blue))
+        Assert.True(Pixels(pages(1), Color.Blue) > 0)
+        Assert.Equal(0, Pixels(pages(1), Color.Red))
+    End Sub
+
+    <Fact>
+    Public Sub ChangeFormMarksTheChangedItemsInRed()
+        Assert.Empty(Preview(form, DataFile("d053.xml")))
+        Assert.Equal("アマチュア局の変更申請（届）", form.TextBoxApplication.Text)
+        Dim pages = PreviewPages(form)
+        Assert.Equal(2, pages.Length)
+        Assert.True(Pixels(pages(0), Color.Red) > 0)
+        Assert.True(Pixels(pages(1), Color.Red) > 0)
+    End Sub
+
+    <Fact>
+    Public Sub UnknownProcedureAndEmptyFileName()
+        Assert.Empty(Preview(form, ChangedFile("d052.xml", "D052", "D099")))
+        Assert.Equal("", form.TextBoxApplication.Text)
+        Assert.Equal(0, Pixels(PreviewPages(form).Single(), Color.Black))
+
+        Assert.Equal({"GetPrimayItemsで_TetsuzukiIdが設定されていない"}, Preview(form, ChangedFile("d052.xml", "<m:手続ID>D052</m:手続ID>", "")))
+        Assert.Equal({"ファイル名が入力されていません"}, Preview(form, ""))
+    End Sub
+
+    <Fact>
+    Public Sub PrintWritesAsManyPagesAsThePreviewShows()
+        Preview(form, DataFile("d051.xml"))
+        Dim previewed = PreviewPages(form).Length
+        Dim folder = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
+        Dim before = If(Directory.Exists(folder), Directory.GetFiles(folder, "*.pdf"), {})
+        form.PrintDocument1.PrintController = New Printing.StandardPrintController()
+        form.PrintDocument1.Print()
+        Dim pdf As String = Nothing
+        For wait = 1 To 60
+            pdf = If(Directory.Exists(folder), Directory.GetFiles(folder, "*.pdf").Except(before).FirstOrDefault(), Nothing)
+            If pdf IsNot Nothing Then Exit For
+            Threading.Thread.Sleep(500)
+        Next
+        Assert.NotNull(pdf)
+        Threading.Thread.Sleep(1000)
+        Dim info = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("pdfinfo", pdf) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim pages = info.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.None).Single(Function(l) l.StartsWith("Pages:"))
+        Assert.Equal(previewed, CInt(pages.Substring(6).Trim()))
+    End Sub
+End Class
