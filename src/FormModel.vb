@@ -72,6 +72,8 @@ Public Class FormModel
                 End If
             Next
 
+            ' The table is filled before it is bound: Mono's grid shows no row added to a bound
+            ' table.
             BindingSource1.DataSource = DataTable1
             BindingNavigator1.BindingSource = BindingSource1
             DataGridView1.DataSource = BindingSource1

@@ -40,7 +40,7 @@ Public Class FileAndUnitTests
         Assert.Equal("ZIPファイル内に ""sinsei.xml"" がありません", Refer(ZipOf("d052.xml", "D052/other.xml")).First())
         Dim missing = Path.Combine(Path.GetTempPath(), "missing.xml")
         Assert.Equal("ファイル(" & missing.Replace("/", "\") & "） が見つかりません", Preview(form, missing).First())
-        Dim text = Path.ChangeExtension(ChangedFile("d052.xml", "D052", "D052"), ".txt")
+        Dim text = Path.Combine(Path.GetTempPath(), "d052.txt")
         Assert.Equal(text.Replace("/", "\") & " が拡張子エラー", Preview(form, text).First())
         Assert.Equal({"GetPrimayItemsで_TetsuzukiIdが設定されていない"}, Refer(ChangedFile("d052.xml", "<m:手続ID>D052</m:手続ID>", "")))
     End Sub
