@@ -202,6 +202,7 @@ Public Class FormDLitePrinter
         InputFilePath = My.Settings.FileName
         Application = My.Settings.Application
         License = My.Settings.License
+        Callsign = My.Settings.Callsign
 
         Dim appver As Version = System.Reflection.Assembly.GetExecutingAssembly().GetName().Version
         LabelVersion.Text = "Ver. " + appver.ToString()
@@ -249,14 +250,18 @@ Public Class FormDLitePrinter
     ''' <summary>
     ''' PrintPreviewDialog1 is reused, so the toolbar is patched only once. Controls(1) is taken as
     ''' the ToolStrip and Items(0) as its built-in print button. That button is swapped for one
-    ''' raising print_click, so a printer is chosen before printing. A toolbar that is not a
-    ''' ToolStrip (Mono's) is left as it is.
+    ''' raising print_click, so a printer is chosen before printing. Where Controls(1) is no
+    ''' ToolStrip (Mono's dialog), print_click is joined to Buttons(0) of the ToolBar at Controls(0).
     ''' </summary>
     Private Sub PrintPreviewDialog1_Load(sender As Object, e As EventArgs) Handles PrintPreviewDialog1.Load
         If Not print_toolbar_flg Then
             print_toolbar_flg = True
             Dim toolstrp As ToolStrip = TryCast(PrintPreviewDialog1.Controls(1), ToolStrip)
-            If toolstrp Is Nothing Then Exit Sub
+            If toolstrp Is Nothing Then
+                Dim toolbr As ToolBar = DirectCast(PrintPreviewDialog1.Controls(0), ToolBar)
+                AddHandler toolbr.ButtonClick, Sub(s, ev) If ev.Button Is toolbr.Buttons(0) Then print_click(s, ev)
+                Exit Sub
+            End If
 
             Dim imge As Image = toolstrp.Items(0).Image
             toolstrp.Items.RemoveAt(0)
@@ -276,6 +281,7 @@ Public Class FormDLitePrinter
             Dim pd As PrintDialog = New PrintDialog()
             pd.Document = PrintDocument1
             If pd.ShowDialog() = DialogResult.OK Then
+                PrintDocument1.PrintController = New PrintControllerWithStatusDialog(New Printing.StandardPrintController())
                 PrintDocument1.Print()
             End If
         Else

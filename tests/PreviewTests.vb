@@ -53,13 +53,20 @@ Public Class PreviewTests
     End Sub
 
     <Fact>
-    Public Sub PrintWritesAsManyPagesAsThePreviewShows()
-        Preview(form, DataFile("d051.xml"))
-        Dim previewed = PreviewPages(form).Length
+    Public Sub PrintButtonOfThePreviewPrintsAsManyPagesAsItShows()
         Dim folder = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
         Dim before = If(Directory.Exists(folder), Directory.GetFiles(folder, "*.pdf"), {})
-        form.PrintDocument1.PrintController = New Printing.StandardPrintController()
-        form.PrintDocument1.Print()
+        ' The preview's print button opens the PrintDialog, whose OK prints on the default (PDF) printer.
+        form.TextBoxFileName.Text = DataFile("d051.xml")
+        Assert.Empty(WithDialogs(Sub() form.ButtonPreview.PerformClick(),
+            Sub(dialog)
+                If TypeOf dialog Is PrintPreviewDialog Then
+                    Dim toolbar = DirectCast(dialog.Controls(0), ToolBar)
+                    GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(toolbar, {New ToolBarButtonClickEventArgs(toolbar.Buttons(0))})
+                Else
+                    dialog.AcceptButton.PerformClick()
+                End If
+            End Sub))
         Dim pdf As String = Nothing
         For wait = 1 To 60
             pdf = If(Directory.Exists(folder), Directory.GetFiles(folder, "*.pdf").Except(before).FirstOrDefault(), Nothing)
@@ -70,6 +77,6 @@ Public Class PreviewTests
         Threading.Thread.Sleep(1000)
         Dim info = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("pdfinfo", pdf) With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Dim pages = info.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.None).Single(Function(l) l.StartsWith("Pages:"))
-        Assert.Equal(previewed, CInt(pages.Substring(6).Trim()))
+        Assert.Equal(PreviewPages(form).Length, CInt(pages.Substring(6).Trim()))
     End Sub
 End Class

@@ -48,6 +48,7 @@ Public Class StartTests
             Assert.Equal(DataFile("d055.xml").Replace("/", "\"), form.TextBoxFileName.Text)
             Assert.Equal("アマチュア局の廃止届", form.TextBoxApplication.Text)
             Assert.Equal("近ア第111111号", form.TextBoxLicense.Text)
+            Assert.Equal("JL3XXX", form.TextBoxCallsign.Text)
         Finally
             form.Close()
         End Try
