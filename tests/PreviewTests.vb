@@ -77,6 +77,9 @@ Public Class PreviewTests
         Threading.Thread.Sleep(1000)
         Dim info = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("pdfinfo", pdf) With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Dim pages = info.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.None).Single(Function(l) l.StartsWith("Pages:"))
+        ' The next preview draws into the preview again, not onto the printer.
+        Assert.Empty(Preview(form, DataFile("d051.xml")))
         Assert.Equal(PreviewPages(form).Length, CInt(pages.Substring(6).Trim()))
+        Assert.Single(Directory.GetFiles(folder, "*.pdf").Except(before))
     End Sub
 End Class
