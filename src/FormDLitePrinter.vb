@@ -281,7 +281,8 @@ Public Class FormDLitePrinter
             Dim pd As PrintDialog = New PrintDialog()
             pd.Document = PrintDocument1
             If pd.ShowDialog() = DialogResult.OK Then
-                ' Mono's preview leaves its own controller on the document and reuses it; it is put back after printing.
+                ' Mono's preview leaves its own controller on the document and reuses it, so it is
+                ' put back after printing.
                 Dim previewController As Printing.PrintController = PrintDocument1.PrintController
                 PrintDocument1.PrintController = New PrintControllerWithStatusDialog(New Printing.StandardPrintController())
                 PrintDocument1.Print()

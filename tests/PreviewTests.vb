@@ -57,8 +57,7 @@ Public Class PreviewTests
         Dim folder = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
         Dim before = If(Directory.Exists(folder), Directory.GetFiles(folder, "*.pdf"), {})
         ' The preview's print button opens the PrintDialog, whose OK prints on the default (PDF) printer.
-        form.TextBoxFileName.Text = DataFile("d051.xml")
-        Assert.Empty(WithDialogs(Sub() form.ButtonPreview.PerformClick(),
+        Assert.Empty(Preview(form, DataFile("d051.xml"),
             Sub(dialog)
                 If TypeOf dialog Is PrintPreviewDialog Then
                     Dim toolbar = DirectCast(dialog.Controls(0), ToolBar)

@@ -73,10 +73,13 @@ Friend Module Ui
         Return texts
     End Function
 
-    ''' <summary>Types a path into ファイル名 and presses プレビュー; returns the messages shown.</summary>
-    Friend Function Preview(form As FormDLitePrinter, file As String) As List(Of String)
+    ''' <summary>
+    ''' Types a path into ファイル名 and presses プレビュー; the preview and the windows it opens go
+    ''' to onDialog as in WithDialogs. Returns the messages shown.
+    ''' </summary>
+    Friend Function Preview(form As FormDLitePrinter, file As String, Optional onDialog As Action(Of Form) = Nothing) As List(Of String)
         form.TextBoxFileName.Text = file
-        Return WithDialogs(Sub() form.ButtonPreview.PerformClick())
+        Return WithDialogs(Sub() form.ButtonPreview.PerformClick(), onDialog)
     End Function
 
     ''' <summary>The pages that PrintDocument1 draws, as the preview draws them.</summary>
