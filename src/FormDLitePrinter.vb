@@ -420,7 +420,7 @@ Public Class FormDLitePrinter
         wkPath = Path
 
         If Strings.Left(wkPath, 5) = "https" Then
-            i = Me.Text.Length - Me.Text.Replace(Me.Text, "").Length
+            i = wkPath.Length - wkPath.Replace("/", "").Length
             If i = 3 Then
                 Path = Environ("UserProfile")
                 ret = wkPath
@@ -452,7 +452,7 @@ Public Class FormDLitePrinter
         Dim fdlg As OpenFileDialog = OpenFileDialog1
         If InputFileDir <> "" Then
             fdlg.FileName = IO.Path.GetFileName(InputFilePath)
-            fdlg.InitialDirectory = IO.Path.GetDirectoryName(InputFileDir)
+            fdlg.InitialDirectory = InputFileDir
         End If
         'ダイアログを表示し「OK」ボタンがクリックされたら
         If fdlg.ShowDialog() = DialogResult.OK Then
@@ -576,21 +576,21 @@ Public Class FormDLitePrinter
             Exit Sub
         End If
 
-        Dim sr As New StreamReader(JichitaiCodeFilePath)
-        If jichitai.Count = 0 Then
-            Do
-                line = sr.ReadLine()
-                If line Is Nothing Then
-                    Exit Do
-                End If
-                wk = line.Replace(vbTab, " ")
-                item = wk.Split(" ")
-                If item.Length >= 2 Then
-                    jichitai.Add(item(0), item(1))
-                End If
-            Loop
-            sr.Dispose()
-        End If
+        Using sr As New StreamReader(JichitaiCodeFilePath)
+            If jichitai.Count = 0 Then
+                Do
+                    line = sr.ReadLine()
+                    If line Is Nothing Then
+                        Exit Do
+                    End If
+                    wk = line.Replace(vbTab, " ")
+                    item = wk.Split(" ")
+                    If item.Length >= 2 Then
+                        jichitai.Add(item(0), item(1))
+                    End If
+                Loop
+            End If
+        End Using
     End Sub
     Private Sub GetPrimayItems()
 
@@ -825,7 +825,7 @@ Public Class FormDLitePrinter
         ' "1500" gives 1.5 and so 2kW, since CInt rounds halves to even. Empty or zero input gives
         ' "".
         Dim tani As String = ""
-        Dim taniTbl() As String = {"kW", "W", "mW", "'nW", "uW"}
+        Dim taniTbl() As String = {"kW", "W", "mW", "uW", "nW"}
         Dim yotei As Double() = {1000, 1, 0.001, 0.000001, 0.000000001}
         Dim wkYotei As Double
         Dim ret As String
@@ -997,7 +997,7 @@ Public Class FormDLitePrinter
         ' children keyed the same way. License must equal the formatted number from XmlMenkyo
         ' exactly. Returns "Model (Comment)" for the first matching unit with a non-empty Model,
         ' else "".
-        If License.Length = 0 OrElse UnitNo.Length = 0 Then
+        If License.Length = 0 OrElse UnitNo.Length = 0 OrElse _UnitXML.DocumentElement Is Nothing Then
             Return ("")
         End If
         Dim nodeList As XmlNodeList = _UnitXML.DocumentElement.SelectNodes("License")
@@ -1008,8 +1008,8 @@ Public Class FormDLitePrinter
                 Dim NodeUnit As XmlNodeList = node.SelectNodes("Unit")
                 For Each wkUnit As XmlNode In NodeUnit
                     If wkUnit.Attributes(0).Value = UnitNo Then
-                        Dim Model As String = wkUnit.SelectSingleNode("Model").InnerText
-                        Dim Comment As String = wkUnit.SelectSingleNode("Comment").InnerText
+                        Dim Model As String = wkUnit.SelectSingleNode("Model")?.InnerText
+                        Dim Comment As String = wkUnit.SelectSingleNode("Comment")?.InnerText
                         If Model <> "" Then
                             ret = Model & " (" & Comment & ")"
                             Exit For
@@ -1033,7 +1033,7 @@ Public Class FormDLitePrinter
     Private Function GetGitekiCode(Giteki As String) As String
         ' The result is every attribute value of the first matching Giteki element, each preceded
         ' by a space, so a hit always starts with a space. No hit gives "".
-        If Giteki.Length = 0 Then
+        If Giteki.Length = 0 OrElse _GitekiXML.DocumentElement Is Nothing Then
             Return ("")
         End If
 
@@ -1577,6 +1577,9 @@ Public Class FormDLitePrinter
             ' and applies the hard-margin shift. Within a run it is drawn only on the first page.
             PrintHenkouShinseisho_PrintPage(e, True)
             PrintedShinseisho = True
+        Else
+            ' Later pages get the same hard-margin shift.
+            e.Graphics.TranslateTransform(PrintDocument1.DefaultPageSettings.HardMarginX * -1, PrintDocument1.DefaultPageSettings.HardMarginY * -1)
         End If
 
         If PrintedJikousho = False Then
@@ -2016,6 +2019,7 @@ Public Class FormDLitePrinter
         DrawLine(e, CPoint(25), linePosYTop, CPoint(85), linePosYBottom, False, True, True, True)
         DrawString(e, text, strFont, Brushes.Black, CPoint(87), stringPosY, print)
         DrawLine(e, CPoint(85), linePosYTop, CPoint(190), linePosYBottom, False, True, False, True)
+        strFont.Dispose()
 
     End Sub
 
@@ -2119,9 +2123,9 @@ Public Class FormDLitePrinter
         WszXPath = "//p:申請書/p:事項書_工事設計書情報/p:申請_届出_者名等/p:国籍"
         WszJusho = GetShinseiXml(WszXPath)
         If WszJusho <> "" Then
-            ' Nationality codes are looked up in the same jichitai list; a code not in it throws
-            ' KeyNotFoundException out of the print handler.
-            WszJusho = jichitai(WszJusho)
+            ' Nationality codes are looked up in the same jichitai list; as in XmlJusho, a code
+            ' not in it gives "".
+            WszJusho = If(jichitai.ContainsKey(WszJusho), jichitai(WszJusho), "")
         Else
             WszJusho = ""
         End If
@@ -2664,7 +2668,7 @@ Public Class FormDLitePrinter
             text = "終段管"
             maxcnt = Math.Max(WkKikilist.Count, TenkaBa.Count)
             For i = 0 To maxcnt - 1
-                If WkKikilist(i) <> "" Then
+                If i > WkKikilist.Count - 1 OrElse WkKikilist(i) <> "" Then
                     currentRow += 1
 
                     RowToPos(currentRow)
@@ -2718,7 +2722,7 @@ Public Class FormDLitePrinter
         Next
 
         If Title = "" Then
-            DrawLine(e, CPoint(25), linePosYTop, CPoint(190), linePosYBottom, False, True, False, False)
+            DrawLine(e, CPoint(25), linePosYTop, CPoint(190), linePosYBottom, False, True, False, False, Print)
         End If
 
     End Sub
@@ -2773,7 +2777,7 @@ Public Class FormDLitePrinter
         DrawLine(e, CPoint(85), linePosYTop, CPoint(190), linePosYBottom, False, True, False, True, Print)
 
         Node = rootNode.SelectSingleNode("p:その他の工事設計", nsmgr)
-        WszText = GetSoutsuCode("その他の工事設計", Node.InnerText, "aaa電波法第３章に規定する条件に合致する。")
+        WszText = GetSoutsuCode("その他の工事設計", Node.InnerText, "電波法第３章に規定する条件に合致する。")
         currentRow += 1
 
         RowToPos(currentRow)

@@ -62,10 +62,10 @@ Public Class FormModel
                     For Each UnitEl As XmlElement In UnitElementList
                         Dim row As DataRow = DataTable1.NewRow()
                         row.Item(itemName(0)) = UnitEl.GetAttribute(ConstId)
-                        ' A Unit lacking a Model or Comment child throws here; the catch below
-                        ' shows a message, and rows added before it stay in the table.
-                        row.Item(itemName(1)) = UnitEl.SelectSingleNode(ConstModel).InnerText
-                        row.Item(itemName(2)) = UnitEl.SelectSingleNode(ConstComment).InnerText
+                        ' A Unit lacking a Model or Comment child reads it as "", so every unit
+                        ' is listed and saved again on close.
+                        row.Item(itemName(1)) = If(UnitEl.SelectSingleNode(ConstModel)?.InnerText, "")
+                        row.Item(itemName(2)) = If(UnitEl.SelectSingleNode(ConstComment)?.InnerText, "")
                         DataTable1.Rows.Add(row)
                     Next
                     Exit For
@@ -102,6 +102,10 @@ Public Class FormModel
 
     Private Sub FormModel_Closing(sender As Object, e As CancelEventArgs) Handles MyBase.Closing
 
+        ' A file that could not be read at load is left as it is.
+        If rootElement Is Nothing Then
+            Exit Sub
+        End If
         LicenseElement = StoreLicenseElement
         If isNewLisense Then
             ' 新規免許の場合

@@ -95,4 +95,29 @@ Public Class FileAndUnitTests
         Preview(form, DataFile("d051.xml"))
         Assert.True(Pixels(PreviewPages(form)(1), Color.Blue) > blueBefore)
     End Sub
+
+    <Fact>
+    Public Sub UnitFileThatLacksAChildOrIsMissingLosesNoUnits()
+        ' Unit 1 has no Comment: both units are listed, and closing saves both again.
+        Dim unitFile = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SouchiUnit.xml")
+        File.WriteAllText(unitFile, "<root><License Id=""関ア第123456号""><Unit Id=""1""><Model>EX-100</Model></Unit>" &
+                          "<Unit Id=""2""><Model>SW-7</Model><Comment>sub</Comment></Unit></License></root>")
+        Preview(form, DataFile("d051.xml"))
+        Dim rows As New List(Of String)
+        Dim listRows = Sub(grid As DataGridView) rows.AddRange(grid.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).Select(Function(r) $"{r.Cells(0).Value} {r.Cells(1).Value}"))
+        Assert.Empty(ShowModel(listRows))
+        Assert.Equal({"1 EX-100", "2 SW-7"}, rows)
+        Assert.Equal({"1", "2"}, XDocument.Load(unitFile).Root.<License>.<Unit>.Select(Function(u) u.@Id))
+
+        ' A missing file: the window shows its error and closes without writing one.
+        File.Delete(unitFile)
+        rows.Clear()
+        Try
+            Assert.Equal({"エラー　発生", "【" & form.SouchiUnitFilePath & "】 が見つからない"}, ShowModel(listRows))
+            Assert.Empty(rows)
+            Assert.False(File.Exists(unitFile))
+        Finally
+            File.WriteAllText(unitFile, "<root />")
+        End Try
+    End Sub
 End Class

@@ -30,6 +30,11 @@ Public Class PreviewTests
         Assert.Equal(0, Pixels(pages(0), Color.Blue))
         Assert.True(Pixels(pages(1), Color.Blue) > 0)
         Assert.Equal(0, Pixels(pages(1), Color.Red))
+
+        ' A final-stage tube with more voltages than names: each voltage gets its row.
+        Dim voltage = "<p:電圧情報><p:電圧>13.8</p:電圧></p:電圧情報>"
+        Assert.Empty(Preview(form, ChangedFile("d051.xml", voltage, voltage & voltage.Replace("13.8", "12"))))
+        Assert.Equal(2, PreviewPages(form).Length)
     End Sub
 
     <Fact>
@@ -56,8 +61,13 @@ Public Class PreviewTests
     Public Sub PrintButtonOfThePreviewPrintsAsManyPagesAsItShows()
         Dim folder = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
         Dim before = If(Directory.Exists(folder), Directory.GetFiles(folder, "*.pdf"), {})
+        ' Twelve transmitters, so that the preview breaks inside their list; the print starts again
+        ' at the first.
+        Dim xml = File.ReadAllText(DataFile("d051.xml"))
+        Dim transmitters = xml.Substring(xml.IndexOf("<p:工事設計1>"), xml.IndexOf("<p:工事設計2>") - xml.IndexOf("<p:工事設計1>"))
+        Dim twelveTransmitters = ChangedFile("d051.xml", "<p:工事設計2>", String.Concat(Enumerable.Repeat(transmitters, 5)) & "<p:工事設計2>")
         ' The preview's print button opens the PrintDialog, whose OK prints on the default (PDF) printer.
-        Assert.Empty(Preview(form, DataFile("d051.xml"),
+        Assert.Empty(Preview(form, twelveTransmitters,
             Sub(dialog)
                 If TypeOf dialog Is PrintPreviewDialog Then
                     Dim toolbar = DirectCast(dialog.Controls(0), ToolBar)
@@ -77,8 +87,8 @@ Public Class PreviewTests
         Dim info = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("pdfinfo", pdf) With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Dim pages = info.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.None).Single(Function(l) l.StartsWith("Pages:"))
         ' The next preview draws into the preview again, not onto the printer.
-        Assert.Empty(Preview(form, DataFile("d051.xml")))
-        Assert.Equal(PreviewPages(form).Length, CInt(pages.Substring(6).Trim()))
+        Assert.Empty(Preview(form, twelveTransmitters))
+        Assert.Equal({3, 3}, {PreviewPages(form).Length, CInt(pages.Substring(6).Trim())})
         Assert.Single(Directory.GetFiles(folder, "*.pdf").Except(before))
     End Sub
 End Class
