@@ -64,7 +64,8 @@ Public Class PreviewTests
         ' Twelve transmitters, so that the preview breaks inside their list; the print starts again
         ' at the first.
         Dim xml = File.ReadAllText(DataFile("d051.xml"))
-        Dim transmitters = xml.Substring(xml.IndexOf("<p:工事設計1>"), xml.IndexOf("<p:工事設計2>") - xml.IndexOf("<p:工事設計1>"))
+        Dim first = xml.IndexOf("<p:工事設計1>")
+        Dim transmitters = xml.Substring(first, xml.IndexOf("<p:工事設計2>") - first)
         Dim twelveTransmitters = ChangedFile("d051.xml", "<p:工事設計2>", String.Concat(Enumerable.Repeat(transmitters, 5)) & "<p:工事設計2>")
         ' The preview's print button opens the PrintDialog, whose OK prints on the default (PDF) printer.
         Assert.Empty(Preview(form, twelveTransmitters,
