@@ -207,7 +207,6 @@ Public Class FormDLitePrinter
         Dim appver As Version = System.Reflection.Assembly.GetExecutingAssembly().GetName().Version
         LabelVersion.Text = "Ver. " + appver.ToString()
 
-        Dim nt As New NameTable
         ' nsmgr must exist before any XPath query into the application file.
         nsmgr = New XmlNamespaceManager(_ShinseiXML.NameTable)
         nsmgr.AddNamespace("ds", "http://www.w3.org/2000/09/xmldsig#")
@@ -243,7 +242,6 @@ Public Class FormDLitePrinter
         My.Settings.Callsign = Callsign
 
         My.Settings.Save()
-        Return
 
     End Sub
 
@@ -346,9 +344,8 @@ Public Class FormDLitePrinter
         PrintDocument1.OriginAtMargins = False
 
         ' Pages refers to PrintDocument1.DefaultPageSettings itself, so the margins set here stay
-        ' on the document. Setting Pages to Nothing only drops the local reference.
+        ' on the document.
         Dim Pages As Printing.PageSettings = PrintDocument1.DefaultPageSettings
-        Dim PrintSize As New Printing.PaperSize("A4", CPoint(210), CPoint(297))    '幅、高さの順で指定（ポイント指定）
         Pages.Landscape = False
         Pages.Margins.Top = CPoint(20)
         Pages.Margins.Bottom = CPoint(20)
@@ -359,7 +356,6 @@ Public Class FormDLitePrinter
         ' (1169 − 79 − 79) / 20 = 50.55, stored as 51.
         maxRow = (Pages.PaperSize.Height - Pages.Margins.Top - Pages.Margins.Bottom) / RowHeight
         rowWidth = Pages.PaperSize.Width - Pages.Margins.Left
-        Pages = Nothing
 
         ' FHeight takes the font size in points, 10, and RowToPos uses it as a height in page
         ' units.
@@ -459,7 +455,6 @@ Public Class FormDLitePrinter
             'OKボタンがクリックされたとき、選択されたファイル名を表示する
             InputFilePath = OneDrivePath(fdlg.FileName)
         End If
-        fdlg = Nothing
     End Sub
 
 
@@ -689,8 +684,6 @@ Public Class FormDLitePrinter
         Dim wsz As String
         Dim bikou As New List(Of String)    '通信欄内容
 
-        result.Clear()
-
         nodelist = _ShinseiXML.SelectNodes(Path, nsmgr)
         For Each node In nodelist
             wsz = GetSoutsuCode("添付書類", node.SelectSingleNode("p:書類種別", nsmgr).InnerText, "")
@@ -716,7 +709,6 @@ Public Class FormDLitePrinter
     '申請書の様式バーション
     Private Function XmlYousikiVersion() As String
         'SINSEI.XMLより再免許情報を返す
-        Dim nodelist As XmlNodeList
         Dim Path As String
 
         Path = "//m:構成管理情報/m:申請書属性情報/m:申請書様式バージョン"
@@ -824,13 +816,10 @@ Public Class FormDLitePrinter
         ' non-zero integer part, then rounds with CInt. "50" gives 50W, "0.5" gives 500mW, and
         ' "1500" gives 1.5 and so 2kW, since CInt rounds halves to even. Empty or zero input gives
         ' "".
-        Dim tani As String = ""
         Dim taniTbl() As String = {"kW", "W", "mW", "uW", "nW"}
         Dim yotei As Double() = {1000, 1, 0.001, 0.000001, 0.000000001}
         Dim wkYotei As Double
-        Dim ret As String
 
-        ret = ""
         ' Prefixing "0" makes an empty string parse as 0; text that is not a number makes CDbl
         ' throw.
         wkYotei = CDbl("0" & Power)
@@ -844,7 +833,7 @@ Public Class FormDLitePrinter
             End If
         Next
 
-        Return (ret)
+        Return ("")
 
     End Function
 
@@ -856,7 +845,6 @@ Public Class FormDLitePrinter
         Dim retStr As New List(Of String)   '返却するリスト
         Dim lengthWkInt As Integer
 
-        retStr.Clear()
         Bikou = Bikou.Replace(vbTab, "")
         If Bikou.Length = 0 Then
             Return (retStr)
@@ -896,7 +884,6 @@ Public Class FormDLitePrinter
         Dim charCount As Integer
         Dim wszText As String = ""
 
-        retStr.Clear()
         Bikou = Bikou.Replace(vbTab, "")
         If Bikou.Length = 0 Then
             Return (retStr)
@@ -1088,7 +1075,7 @@ Public Class FormDLitePrinter
         Dim Bikou As List(Of String)
         Dim item As String
         Dim RectangleText As Rectangle
-        Dim sf As New System.Drawing.StringFormat
+        Dim sf As StringFormat
 
         '内部の単位は-->ポイント=1/96Inch
         PrintDocument1.OriginAtMargins = False
@@ -1099,7 +1086,6 @@ Public Class FormDLitePrinter
         'Pages.HardMarginY = 回転バグを取り除くHardMarginXとHardMarginYを使う
         e.Graphics.TranslateTransform(Pages.HardMarginX * -1, Pages.HardMarginY * -1)
 
-        Dim PrintSize As New Printing.PaperSize("A4", CPoint(210), CPoint(297))    '幅、高さの順で指定（ポイント指定）
         Pages.Landscape = False
         Pages.Margins.Top = CPoint(20)
         Pages.Margins.Bottom = CPoint(20)
@@ -1108,7 +1094,6 @@ Public Class FormDLitePrinter
 
         maxRow = (Pages.PaperSize.Height - Pages.Margins.Top - Pages.Margins.Bottom) / RowHeight
         rowWidth = Pages.PaperSize.Width - Pages.Margins.Left
-        Pages = Nothing
 
         FHeight = strFont.Size   'フォント高さ
 
@@ -1131,9 +1116,6 @@ Public Class FormDLitePrinter
         RowToPos(currentRow)
         RectangleText = New Rectangle(0, stringPosY, rowWidth, RowHeight)
         sf.Alignment = StringAlignment.Far
-        Dim wszNen As String = "年"
-        Dim wszGatsu As String = "月"
-        Dim wszHi As String = "日"
 
         text = "年　　　" & "月　　　" & "日"
         e.Graphics.DrawString(text, strFont, Brushes.Black, RectangleText, sf)
@@ -1296,7 +1278,6 @@ Public Class FormDLitePrinter
         WszXPath = "//p:申請書/p:備考/p:備考_入力欄"
         text = GetShinseiXml(WszXPath)
 
-        Bikou = New List(Of String)  '通信欄内容
         Bikou = XmlBikou(text, 350, strFont)
         WszShikuJyoson = "⑥ 備考"
         ' The ⑥ label is drawn only on the first note row.
@@ -1355,13 +1336,10 @@ Public Class FormDLitePrinter
 
 
     ''' <summary>
-    ''' Closure form on one page, laid out like the renewal form but with its own local page size
-    ''' values.
+    ''' Closure form on one page, laid out like the renewal form but with its own local page width.
     ''' </summary>
     Private Sub PrintHaikyoku_PrintPage(sender As Object, e As Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
         Dim pageWidth As Integer
-        Dim pageRowHeight As Integer = 20
-        Dim paperHeight As Integer
         Dim text As String
         Dim WszJusho As String
         Dim WszShikuJyoson As String
@@ -1380,7 +1358,6 @@ Public Class FormDLitePrinter
         'Pages.HardMarginY = 回転バグを取り除くHardMarginXとHardMarginYを使う
         e.Graphics.TranslateTransform(Pages.HardMarginX * -1, Pages.HardMarginY * -1)
 
-        Dim PrintSize As New Printing.PaperSize("A4", CPoint(210), CPoint(297))    '幅、高さの順で指定（ポイント指定）
         Pages.Landscape = False
 
         Pages.Margins.Top = CPoint(20)
@@ -1388,9 +1365,7 @@ Public Class FormDLitePrinter
         Pages.Margins.Left = CPoint(20)
         Pages.Margins.Right = CPoint(20)
 
-        paperHeight = (Pages.PaperSize.Height - Pages.Margins.Top - Pages.Margins.Bottom) / pageRowHeight
         pageWidth = Pages.PaperSize.Width - Pages.Margins.Left
-        Pages = Nothing
 
         FHeight = strFont.Size   'フォント高さ
 
@@ -1398,7 +1373,7 @@ Public Class FormDLitePrinter
         currentRow += 2
 
         RowToPos(currentRow)
-        RectangleText = New Rectangle(0, stringPosY, pageWidth, pageRowHeight)
+        RectangleText = New Rectangle(0, stringPosY, pageWidth, RowHeight)
         sf = New StringFormat
         sf.Alignment = StringAlignment.Far
 
@@ -1406,13 +1381,13 @@ Public Class FormDLitePrinter
         currentRow += 1
 
         RowToPos(currentRow)
-        RectangleText = New Rectangle(0, stringPosY, pageWidth, pageRowHeight)
+        RectangleText = New Rectangle(0, stringPosY, pageWidth, RowHeight)
         sf.Alignment = StringAlignment.Center
         e.Graphics.DrawString(_Application, strFont, Brushes.Black, RectangleText, sf)
         currentRow += 1
 
         RowToPos(currentRow)
-        RectangleText = New Rectangle(0, stringPosY, pageWidth, pageRowHeight)
+        RectangleText = New Rectangle(0, stringPosY, pageWidth, RowHeight)
         sf.Alignment = StringAlignment.Far
 
 
@@ -1539,7 +1514,6 @@ Public Class FormDLitePrinter
         WszXPath = "//p:申請書/p:廃止情報/p:廃止_備考"
         text = GetShinseiXml(WszXPath)
 
-        Bikou = New List(Of String)  '通信欄内容
         Bikou = XmlBikou(text, 350, strFont)
         WszShikuJyoson = "⑥ 備考"
         For Each item In Bikou
@@ -1694,7 +1668,6 @@ Public Class FormDLitePrinter
         Dim WszTantou As String
         Dim WszXPath As String
         Dim itemNo As Integer = 0
-        Dim XPath As String
         Dim itchiran As XmlNode = _ShinseiXML.SelectSingleNode("//p:申請書/p:事項書_工事設計書情報/p:変更項目", nsmgr)
 
         For i = 0 To Henkouran.Length - 1
@@ -1723,7 +1696,6 @@ Public Class FormDLitePrinter
         'Pages.HardMarginY = 回転バグを取り除くHardMarginXとHardMarginYを使う
         e.Graphics.TranslateTransform(Pages.HardMarginX * -1, Pages.HardMarginY * -1)
 
-        Dim PrintSize As New Printing.PaperSize("A4", CPoint(210), CPoint(297))    '幅、高さの順で指定（ポイント指定）
         Pages.Landscape = False
         Pages.Margins.Top = CPoint(20)
         Pages.Margins.Bottom = CPoint(20)
@@ -1732,12 +1704,9 @@ Public Class FormDLitePrinter
 
         MaxPrintRows = (Pages.PaperSize.Height - Pages.Margins.Top - Pages.Margins.Bottom) / RowHeight
         rowWidth = Pages.PaperSize.Width - Pages.Margins.Left
-        Pages = Nothing
 
         Dim RectangleText As Rectangle
-        Dim sf As New System.Drawing.StringFormat
-        Dim strFont As New Font("HeiseiMin-W3", 10.0)
-        Dim strBrush As Brush
+        Dim sf As StringFormat
 
         FHeight = strFont.Size   'フォント高さ
         currentRow = 0
@@ -1885,9 +1854,6 @@ Public Class FormDLitePrinter
 
         WszXPath = "//p:申請書/p:事項書_工事設計書情報/p:無線局の種別等/p:呼出符号"
         text = GetShinseiXml(WszXPath)
-        If text = "" Then
-            text = ""
-        End If
         currentRow += 1
 
         RowToPos(currentRow)
@@ -1898,9 +1864,6 @@ Public Class FormDLitePrinter
 
         WszXPath = "//p:申請書/p:事項書_工事設計書情報/p:無線局の種別等/p:免許の番号"
         text = XmlMenkyo(WszXPath)
-        If text = "" Then
-            text = ""
-        End If
         currentRow += 1
 
         RowToPos(currentRow)
@@ -2019,7 +1982,6 @@ Public Class FormDLitePrinter
         DrawLine(e, CPoint(25), linePosYTop, CPoint(85), linePosYBottom, False, True, True, True)
         DrawString(e, text, strFont, Brushes.Black, CPoint(87), stringPosY, print)
         DrawLine(e, CPoint(85), linePosYTop, CPoint(190), linePosYBottom, False, True, False, True)
-        strFont.Dispose()
 
     End Sub
 
@@ -2363,7 +2325,6 @@ Public Class FormDLitePrinter
             Next
         End If
 
-        nodeRoot = _ShinseiXML.SelectSingleNode("//p:申請書/p:事項書_工事設計書情報/p:変更項目", nsmgr)
         WszText = ""
         ' Item 13 lists the HenkouranCont label of each set flag: flags 2 and 5 give "9  12  ".
         For i = 0 To Henkouran.Length - 1
@@ -2473,9 +2434,6 @@ Public Class FormDLitePrinter
         DrawLine(e, CPoint(25), linePosYTop, CPoint(65), linePosYBottom, False, False, True, True, Print)
         '周波数帯とサービスコード
         node = n.SelectSingleNode("p:周波数帯", nsmgr)
-        Dim txt As String = node.Value
-        Dim xm As String = node.OuterXml
-        Dim itxt As String = node.InnerText
         text = GetSoutsuCode("周波数帯", node.InnerText)
         DrawString(e, text, strFont, Brushes.Black, CPoint(67), stringPosY, Print)
         DrawLine(e, CPoint(65), linePosYTop, CPoint(85), linePosYBottom, False, True, False, True, Print)
@@ -2715,7 +2673,6 @@ Public Class FormDLitePrinter
         ' Title is shared with PrintBikou_PrintPage, which prints it on the first row and clears
         ' it. A Title of "" afterwards means at least one row was printed, so the group is closed.
         Title = "添付書類"
-        Dim TenpuList = New List(Of String)
         nodeList = Node.SelectNodes("p:添付書類_工事設計書", nsmgr)
         For Each wkNode In nodeList
             PrintBikou_PrintPage(e, wkNode, Print)
@@ -2731,9 +2688,7 @@ Public Class FormDLitePrinter
         ' Design sheet 2: antenna types, frequency measuring equipment, other design and
         ' attachment notes.
         Dim WszText As String
-        Dim WszKubun As String
         Dim WszKikakiBango As String
-        Dim WszXPath As String
 
         Dim rootNode As XmlNode = _ShinseiXML.SelectSingleNode("//p:申請書/p:事項書_工事設計書情報/p:工事設計2", nsmgr)
 
@@ -2803,7 +2758,6 @@ Public Class FormDLitePrinter
         ' One row with document type and file name, then the 通信欄 text wrapped at width 350. Title
         ' prints on the first row only, across calls, until it is set again.
         Dim text As String
-        Dim TenpuList = New List(Of String)
         Dim wkText As String
 
         text = GetSoutsuCode("添付書類", Node.SelectSingleNode("p:書類種別", nsmgr).InnerText)
@@ -2821,14 +2775,12 @@ Public Class FormDLitePrinter
             DrawString(e, text, strFont, Brushes.Black, CPoint(87), stringPosY, Print)
             DrawLine(e, CPoint(85), linePosYTop, CPoint(190), linePosYBottom, False, False, False, True, Print)
         End If
-        TenpuList.Clear()
 
         text = Node.SelectSingleNode("p:通信欄", nsmgr).InnerText
 
         Dim bikou As List(Of String)  '通信欄内容
         bikou = XmlBikou(text, 350, strFont)
-        TenpuList = bikou
-        For Each wkText In TenpuList
+        For Each wkText In bikou
             currentRow += 1
 
             RowToPos(currentRow)
