@@ -27,7 +27,7 @@ Public Class FormDLitePrinter
     Dim _License As String 　　　　 '免許の番号
     Dim _Callsign As String '呼出符号
 
-    Public SoutsuCodFilePath As String
+    Public SoutsuCodeFilePath As String
     Public SouchiUnitFilePath As String
     Public JichitaiCodeFilePath As String
     Public GitekiCodeFilePath As String
@@ -98,14 +98,14 @@ Public Class FormDLitePrinter
     Dim HenkouranCont() As String = {"4.5", "7", "9", "10", "11", "12", "15"}
 
     ''' <summary>
-    ''' Which sections of a multi-page form are finished; PrintedSoutch is the transmitter index to
+    ''' Which sections of a multi-page form are finished; PrintedSouchi is the transmitter index to
     ''' resume at.
     ''' </summary>
     Dim PrintedShinseisho As Boolean
     Dim PrintedJikousho As Boolean
     Dim PrintedSekkeisho1 As Boolean
     Dim PrintedSekkeisho2 As Boolean
-    Dim PrintedSoutch As Integer
+    Dim PrintedSouchi As Integer
 
     Dim print_toolbar_flg As Boolean = False
     Dim print_click As New EventHandler(AddressOf print_start)
@@ -216,7 +216,7 @@ Public Class FormDLitePrinter
         ' AppDir is set by this property, so this line must run before the lookup paths below are
         ' built. The four lookup files must sit beside the executable.
         Me.AppPath = Reflection.Assembly.GetExecutingAssembly().Location
-        SoutsuCodFilePath = AppDir & "\" & SoutsuCodeFileNameConst
+        SoutsuCodeFilePath = AppDir & "\" & SoutsuCodeFileNameConst
         SouchiUnitFilePath = AppDir & "\" & SouchiUnitFileNameConst
         JichitaiCodeFilePath = AppDir & "\" & JichitaiCodeFileNameConst
         GitekiCodeFilePath = AppDir & "\" & GitekiCodeFileNameConst
@@ -254,18 +254,18 @@ Public Class FormDLitePrinter
     Private Sub PrintPreviewDialog1_Load(sender As Object, e As EventArgs) Handles PrintPreviewDialog1.Load
         If Not print_toolbar_flg Then
             print_toolbar_flg = True
-            Dim toolstrp As ToolStrip = TryCast(PrintPreviewDialog1.Controls(1), ToolStrip)
-            If toolstrp Is Nothing Then
-                Dim toolbr As ToolBar = DirectCast(PrintPreviewDialog1.Controls(0), ToolBar)
-                AddHandler toolbr.ButtonClick, Sub(s, ev) If ev.Button Is toolbr.Buttons(0) Then print_click(s, ev)
+            Dim previewToolStrip As ToolStrip = TryCast(PrintPreviewDialog1.Controls(1), ToolStrip)
+            If previewToolStrip Is Nothing Then
+                Dim previewToolBar As ToolBar = DirectCast(PrintPreviewDialog1.Controls(0), ToolBar)
+                AddHandler previewToolBar.ButtonClick, Sub(s, ev) If ev.Button Is previewToolBar.Buttons(0) Then print_click(s, ev)
                 Exit Sub
             End If
 
-            Dim imge As Image = toolstrp.Items(0).Image
-            toolstrp.Items.RemoveAt(0)
+            Dim printImage As Image = previewToolStrip.Items(0).Image
+            previewToolStrip.Items.RemoveAt(0)
 
 
-            toolstrp.Items.Add("", imge, print_click)
+            previewToolStrip.Items.Add("", printImage, print_click)
         End If
     End Sub
 
@@ -305,12 +305,12 @@ Public Class FormDLitePrinter
         If OpenFileDialog1.ShowDialog() = DialogResult.OK Then
             InputFilePath = OpenFileDialog1.FileName
             LoadShinseiXml()
-            GetPrimayItems()
+            GetPrimaryItems()
         End If
     End Sub
 
     Private Sub ButtonPreview_Click(sender As Object, e As EventArgs) Handles ButtonPreview.Click
-        Dim maxX As Integer
+        Dim screenHeight As Integer
 
         If TextBoxFileName.Text = "" Then
             MessageBox.Show("ファイル名が入力されていません", "入力エラー")
@@ -323,19 +323,19 @@ Public Class FormDLitePrinter
             '申請書・事項書・工事設計の読み込み
             LoadShinseiXml()
             '主要項目の取り込み
-            GetPrimayItems()
+            GetPrimaryItems()
 
         End If
 
         'プレビュー画面の大きさ
         PrintPreviewDialog1.PrintPreviewControl.Zoom = 0.85
 
-        ' maxX holds the working-area height; the preview is 900 wide and at most 1200 high.
-        maxX = Screen.PrimaryScreen.WorkingArea.Height
-        If maxX > 1200 Then
+        ' The preview is 900 wide and at most 1200 high.
+        screenHeight = Screen.PrimaryScreen.WorkingArea.Height
+        If screenHeight > 1200 Then
             PrintPreviewDialog1.Size = New Size(900, 1200)
         Else
-            PrintPreviewDialog1.Size = New Size(900, Screen.PrimaryScreen.WorkingArea.Height)
+            PrintPreviewDialog1.Size = New Size(900, screenHeight)
 
         End If
 
@@ -367,7 +367,7 @@ Public Class FormDLitePrinter
         PrintedJikousho = False
         PrintedSekkeisho1 = False
         PrintedSekkeisho2 = False
-        PrintedSoutch = 0
+        PrintedSouchi = 0
         jikousho13PrintedLine = 0
         currentPage = 1
         ' The Handles clauses attach all three page handlers when PrintDocument1 is assigned.
@@ -526,13 +526,13 @@ Public Class FormDLitePrinter
 
     Private Sub LoadSoutsuCodeXML()
         '共通コードXMLのロード
-        If File.Exists(SoutsuCodFilePath) Then
-            _CodeXML.Load(SoutsuCodFilePath)
+        If File.Exists(SoutsuCodeFilePath) Then
+            _CodeXML.Load(SoutsuCodeFilePath)
         Else
             ' A missing lookup file only warns. Its document stays empty, and GetSoutsuCode then
             ' returns its defaults.
             MessageBox.Show(
-                "【 " & SoutsuCodFilePath & "】 が見つからない")
+                "【 " & SoutsuCodeFilePath & "】 が見つからない")
         End If
     End Sub
 
@@ -587,7 +587,7 @@ Public Class FormDLitePrinter
             End If
         End Using
     End Sub
-    Private Sub GetPrimayItems()
+    Private Sub GetPrimaryItems()
 
         '申請手続き
         TetsuzukiId = XmlTetsuzuki()
@@ -817,19 +817,19 @@ Public Class FormDLitePrinter
         ' "1500" gives 1.5 and so 2kW, since CInt rounds halves to even. Empty or zero input gives
         ' "".
         Dim taniTbl() As String = {"kW", "W", "mW", "uW", "nW"}
-        Dim yotei As Double() = {1000, 1, 0.001, 0.000001, 0.000000001}
-        Dim wkYotei As Double
+        Dim taniFactor As Double() = {1000, 1, 0.001, 0.000001, 0.000000001}
+        Dim wkPower As Double
 
         ' Prefixing "0" makes an empty string parse as 0; text that is not a number makes CDbl
         ' throw.
-        wkYotei = CDbl("0" & Power)
-        If wkYotei = 0 Then
+        wkPower = CDbl("0" & Power)
+        If wkPower = 0 Then
             Return ("")
         End If
 
-        For i As Integer = 0 To yotei.Count - 1
-            If Fix(wkYotei / yotei(i)) <> 0 Then
-                Return (CInt(wkYotei / yotei(i)) & taniTbl(i))
+        For i As Integer = 0 To taniFactor.Count - 1
+            If Fix(wkPower / taniFactor(i)) <> 0 Then
+                Return (CInt(wkPower / taniFactor(i)) & taniTbl(i))
             End If
         Next
 
@@ -843,7 +843,7 @@ Public Class FormDLitePrinter
         ' of Length characters. A 120-character line with Length 50 gives 50, 50 and 20. Empty
         ' lines, including the gap between CR and LF, produce nothing.
         Dim retStr As New List(Of String)   '返却するリスト
-        Dim lengthWkInt As Integer
+        Dim pieceCount As Integer
 
         Bikou = Bikou.Replace(vbTab, "")
         If Bikou.Length = 0 Then
@@ -851,19 +851,19 @@ Public Class FormDLitePrinter
         End If
 
         ' 正規表現で改行で分割 (¥rや¥nが混在してもOK)
-        Dim textRegEx As String() = System.Text.RegularExpressions.Regex.Split(Bikou, "[\n\r]")
+        Dim bikouLines As String() = System.Text.RegularExpressions.Regex.Split(Bikou, "[\n\r]")
 
         'Bikou配列1行を50*xに分割
-        For i As Integer = 0 To textRegEx.Count - 1
-            lengthWkInt = textRegEx(i).Length \ Length
-            If textRegEx(i).Length Mod Length <> 0 Then
-                lengthWkInt += 1
+        For i As Integer = 0 To bikouLines.Count - 1
+            pieceCount = bikouLines(i).Length \ Length
+            If bikouLines(i).Length Mod Length <> 0 Then
+                pieceCount += 1
             End If
-            For j As Integer = 0 To lengthWkInt - 1
-                If j = lengthWkInt - 1 Then '最後の行
-                    retStr.Add(textRegEx(i).Substring(j * Length))
+            For j As Integer = 0 To pieceCount - 1
+                If j = pieceCount - 1 Then '最後の行
+                    retStr.Add(bikouLines(i).Substring(j * Length))
                 Else
-                    retStr.Add(textRegEx(i).Substring(j * Length, Length))
+                    retStr.Add(bikouLines(i).Substring(j * Length, Length))
                 End If
             Next j
 
@@ -890,21 +890,21 @@ Public Class FormDLitePrinter
         End If
 
         ' 正規表現で改行で分割 (¥rや¥nが混在してもOK)
-        Dim textRegEx As String() = System.Text.RegularExpressions.Regex.Split(Bikou, "[\n\r]")
+        Dim bikouLines As String() = System.Text.RegularExpressions.Regex.Split(Bikou, "[\n\r]")
 
-        For i As Integer = 0 To textRegEx.Count - 1
+        For i As Integer = 0 To bikouLines.Count - 1
             '備考配列が1行のとき幅を超えない文字列数を求める
             charCount = 1               '文字数
             bikouWidth = 0              '幅
-            While (textRegEx(i).Length <> 0)    '備考配列が空になるまでループ
-                While (bikouWidth < Width And charCount <= textRegEx(i).Length)
-                    wszText = textRegEx(i).Substring(0, charCount)
+            While (bikouLines(i).Length <> 0)    '備考配列が空になるまでループ
+                While (bikouWidth < Width And charCount <= bikouLines(i).Length)
+                    wszText = bikouLines(i).Substring(0, charCount)
                     bikouWidth = TextRenderer.MeasureText(wszText, strFont).Width
                     charCount += 1
                 End While
                 retStr.Add(wszText)
                 ' Removes the piece just emitted; the loop ends when the line is empty.
-                textRegEx(i) = textRegEx(i).Substring(wszText.Length)
+                bikouLines(i) = bikouLines(i).Substring(wszText.Length)
                 charCount = 1
                 bikouWidth = 0
             End While
@@ -971,7 +971,7 @@ Public Class FormDLitePrinter
 
     End Function
     '共通コードXMLよりsectionに一致するkeyを持つキーに対応するデータをかえす
-    Private Function GetConfigInt(Section As String, Key As String, Optional DeFalutValue As Integer = 0) As Integer
+    Private Function GetConfigInt(Section As String, Key As String, Optional DefaultValue As Integer = 0) As Integer
         ' The looked-up text converts implicitly to Integer. A missing entry gives 0, and
         ' non-numeric text throws.
         Return (GetSoutsuCode(Section, Key, "0"))
@@ -979,7 +979,7 @@ Public Class FormDLitePrinter
 
 
     '装置、無線設備、Unit,
-    Private Function GetSoutciUnit(License As String, UnitNo As String) As String
+    Private Function GetSouchiUnit(License As String, UnitNo As String) As String
         ' SouchiUnit.xml holds License elements keyed by their first attribute, each with Unit
         ' children keyed the same way. License must equal the formatted number from XmlMenkyo
         ' exactly. Returns "Model (Comment)" for the first matching unit with a non-empty Model,
@@ -1125,9 +1125,9 @@ Public Class FormDLitePrinter
 
         RowToPos(currentRow)
         text = GetShinseiXml("//p:申請書/p:申請事項/p:宛先")
-        Dim WszAtefsaki As String = GetSoutsuCode("宛先", text, "")
+        Dim WszAtesaki As String = GetSoutsuCode("宛先", text, "")
         Dim WszTantobuka As String = GetSoutsuCode("担当部課", text, "")
-        e.Graphics.DrawString(WszAtefsaki, strFont, Brushes.Black, CPoint(25), stringPosY)
+        e.Graphics.DrawString(WszAtesaki, strFont, Brushes.Black, CPoint(25), stringPosY)
         e.Graphics.DrawString(WszTantobuka, strFont, Brushes.Black, CPoint(85), stringPosY)
         ' Boxes the destination. Throughout the form, the label column spans 25–85 mm and the
         ' value column 85–190 mm.
@@ -1542,8 +1542,8 @@ Public Class FormDLitePrinter
     ''' </summary>
     Private Sub PrintKaisetsuHenkou_PrintPage(sender As Object, e As Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
         Dim nodelist As XmlNodeList
-        Dim Soutch() As Integer
-        Dim SoutchiRow() As Integer
+        Dim SouchiNo() As Integer
+        Dim SouchiRow() As Integer
         Dim SortName As Boolean
 
         If PrintedShinseisho = False Then
@@ -1574,13 +1574,13 @@ Public Class FormDLitePrinter
             PrintedJikousho = True
         End If
 
-        ReDim Soutch(98)   '98まで
-        ReDim SoutchiRow(98)   '98まで
+        ReDim SouchiNo(98)   '98まで
+        ReDim SouchiRow(98)   '98まで
         SortName = True
         If PrintedSekkeisho1 = False Then
             nodelist = _ShinseiXML.SelectNodes("//p:申請書/p:事項書_工事設計書情報/p:工事設計1", nsmgr)
-            ReDim Soutch(nodelist.Count - 1)
-            ReDim SoutchiRow(nodelist.Count - 1)
+            ReDim SouchiNo(nodelist.Count - 1)
+            ReDim SouchiRow(nodelist.Count - 1)
             For i As Integer = 0 To nodelist.Count - 1
                 '送信機の場号の配列を作る
                 Dim text As String = nodelist(i).SelectSingleNode("p:装置の区別等/p:装置の区別", nsmgr).InnerText
@@ -1589,29 +1589,29 @@ Public Class FormDLitePrinter
                     Exit For
                 End If
                 ' CInt throws on text that is not a number.
-                Soutch(i) = CInt(text)
-                SoutchiRow(i) = i
+                SouchiNo(i) = CInt(text)
+                SouchiRow(i) = i
             Next
 
-            ' Sorting the numbers carries the indices along with them, so SoutchiRow lists nodes
+            ' Sorting the numbers carries the indices along with them, so SouchiRow lists nodes
             ' in ascending number order. Example: numbers 3, 1, 2 at indices 0, 1, 2 give
-            ' SoutchiRow 1, 2, 0.
-            Array.Sort(Soutch, SoutchiRow)
+            ' SouchiRow 1, 2, 0.
+            Array.Sort(SouchiNo, SouchiRow)
             ' When any number is blank, only the 15 heading is printed and no transmitter block
             ' follows.
             If SortName Then
-                ' PrintedSoutch is the transmitter that did not fit on the previous page, so the
+                ' PrintedSouchi is the transmitter that did not fit on the previous page, so the
                 ' loop resumes there.
-                For i As Integer = PrintedSoutch To nodelist.Count - 1
+                For i As Integer = PrintedSouchi To nodelist.Count - 1
                     SaveRow = currentRow
                     ' The 15 heading goes only before the first transmitter in sorted order.
                     If i = 0 Then
-                        PrintSekkeishoH_PrintPage(e, nodelist.Item(SoutchiRow(i)), False)
+                        PrintSekkeishoH_PrintPage(e, nodelist.Item(SouchiRow(i)), False)
                     End If
-                    PrintSekkeisho1_PrintPage(e, nodelist.Item(SoutchiRow(i)), False)
+                    PrintSekkeisho1_PrintPage(e, nodelist.Item(SouchiRow(i)), False)
                     If currentRow >= maxRow Then
                         'ページが終わった
-                        PrintedSoutch = i
+                        PrintedSouchi = i
                         currentPage += 1  '新しいページへ
                         currentRow = 1
                         e.HasMorePages = True
@@ -1619,14 +1619,14 @@ Public Class FormDLitePrinter
                     Else
                         currentRow = SaveRow
                         If i = 0 Then
-                            PrintSekkeishoH_PrintPage(e, nodelist.Item(SoutchiRow(i)), True)
+                            PrintSekkeishoH_PrintPage(e, nodelist.Item(SouchiRow(i)), True)
                         End If
-                        PrintSekkeisho1_PrintPage(e, nodelist.Item(SoutchiRow(i)), True)
+                        PrintSekkeisho1_PrintPage(e, nodelist.Item(SouchiRow(i)), True)
                     End If
                 Next
                 PrintedSekkeisho1 = True
             Else
-                PrintSekkeishoH_PrintPage(e, nodelist.Item(SoutchiRow(0)), True)
+                PrintSekkeishoH_PrintPage(e, nodelist.Item(SouchiRow(0)), True)
             End If
         End If
 
@@ -1653,7 +1653,7 @@ Public Class FormDLitePrinter
         PrintedJikousho = False
         PrintedSekkeisho1 = False
         PrintedSekkeisho2 = False
-        PrintedSoutch = 0
+        PrintedSouchi = 0
 
     End Sub
 
@@ -1668,7 +1668,7 @@ Public Class FormDLitePrinter
         Dim WszTantou As String
         Dim WszXPath As String
         Dim itemNo As Integer = 0
-        Dim itchiran As XmlNode = _ShinseiXML.SelectSingleNode("//p:申請書/p:事項書_工事設計書情報/p:変更項目", nsmgr)
+        Dim henkouNode As XmlNode = _ShinseiXML.SelectSingleNode("//p:申請書/p:事項書_工事設計書情報/p:変更項目", nsmgr)
 
         For i = 0 To Henkouran.Length - 1
             Henkouran(i) = False
@@ -1677,13 +1677,13 @@ Public Class FormDLitePrinter
         ' Change procedures require 変更項目 with all seven children; each flag is True when its
         ' element has text. Other procedures leave every flag False, so nothing turns red.
         If _TetsuzukiId = HenkouConst OrElse _TetsuzukiId = YobimenHenkouConst Then
-            Henkouran(0) = (itchiran.SelectSingleNode("p:c.申請_届出_者名等", nsmgr).InnerText) <> ""
-            Henkouran(1) = (itchiran.SelectSingleNode("p:c.無線従事者免許証の番号", nsmgr).InnerText) <> ""
-            Henkouran(2) = (itchiran.SelectSingleNode("p:c.呼出符号", nsmgr).InnerText) <> ""
-            Henkouran(3) = (itchiran.SelectSingleNode("p:c.無線設備の設置場所又は常置場所", nsmgr).InnerText) <> ""
-            Henkouran(4) = (itchiran.SelectSingleNode("p:c.移動範囲", nsmgr).InnerText) <> ""
-            Henkouran(5) = (itchiran.SelectSingleNode("p:c.電波の型式並びに希望する周波数及び空中線電力", nsmgr).InnerText) <> ""
-            Henkouran(6) = (itchiran.SelectSingleNode("p:c.工事設計書", nsmgr).InnerText) <> ""
+            Henkouran(0) = (henkouNode.SelectSingleNode("p:c.申請_届出_者名等", nsmgr).InnerText) <> ""
+            Henkouran(1) = (henkouNode.SelectSingleNode("p:c.無線従事者免許証の番号", nsmgr).InnerText) <> ""
+            Henkouran(2) = (henkouNode.SelectSingleNode("p:c.呼出符号", nsmgr).InnerText) <> ""
+            Henkouran(3) = (henkouNode.SelectSingleNode("p:c.無線設備の設置場所又は常置場所", nsmgr).InnerText) <> ""
+            Henkouran(4) = (henkouNode.SelectSingleNode("p:c.移動範囲", nsmgr).InnerText) <> ""
+            Henkouran(5) = (henkouNode.SelectSingleNode("p:c.電波の型式並びに希望する周波数及び空中線電力", nsmgr).InnerText) <> ""
+            Henkouran(6) = (henkouNode.SelectSingleNode("p:c.工事設計書", nsmgr).InnerText) <> ""
         End If
 
 
@@ -2442,8 +2442,8 @@ Public Class FormDLitePrinter
         text = n.SelectSingleNode("p:記号", nsmgr).InnerText
         ' 記号 XXX prints the all-permitted sentence across the row and skips the power column.
         If text = "XXX" Then
-            Dim WszDencyuusi As String = "指定可能なすべての電波の型式、周波数及び空中線電力"
-            DrawString(e, WszDencyuusi, strFont, Brushes.Black, CPoint(87), stringPosY, Print)
+            Dim WszAllTypes As String = "指定可能なすべての電波の型式、周波数及び空中線電力"
+            DrawString(e, WszAllTypes, strFont, Brushes.Black, CPoint(87), stringPosY, Print)
             DrawLine(e, CPoint(85), linePosYTop, CPoint(190), linePosYBottom, False, True, False, True, Print)
             Exit Sub
         End If
@@ -2487,20 +2487,20 @@ Public Class FormDLitePrinter
         Dim text As String
         Dim wkText As String
         Dim WkKikilist As List(Of String)
-        Dim DenpaList As List(Of String)
+        Dim KosuuList As List(Of String)
         Dim i As Integer
         Dim wkNode As XmlNode
-        Dim TaniNode As XmlNode
+        Dim ShudankanNode As XmlNode
         Dim nodeList As XmlNodeList
         Dim DenpaNodeList As XmlNodeList
         Dim WkDenpaNode As XmlNode
-        Dim TenkaBa As List(Of String)
+        Dim DenatsuList As List(Of String)
 
         currentRow += 1
 
         RowToPos(currentRow)
         text = Node.SelectSingleNode("p:装置の区別等/p:装置の区別", nsmgr).InnerText
-        wkText = GetSoutciUnit(_License, text)
+        wkText = GetSouchiUnit(_License, text)
         DrawString(e, "第　" & text & " 送信機", strFont, Brushes.Black, CPoint(27), stringPosY, Print)
         DrawString(e, wkText, strFont, Brushes.Blue, CPoint(87), stringPosY, Print)
         DrawLine(e, CPoint(25), linePosYTop, CPoint(190), linePosYBottom, False, True, False, False, Print)
@@ -2600,31 +2600,31 @@ Public Class FormDLitePrinter
 
 
         WkKikilist = New List(Of String)
-        DenpaList = New List(Of String)
-        TenkaBa = New List(Of String)
+        KosuuList = New List(Of String)
+        DenatsuList = New List(Of String)
 
         '終段管を求める
-        TaniNode = Node.SelectSingleNode("p:終段管", nsmgr)
+        ShudankanNode = Node.SelectSingleNode("p:終段管", nsmgr)
 
         '終段管の名称・個数情報
-        nodeList = TaniNode.SelectNodes("p:名称個数情報", nsmgr)
+        nodeList = ShudankanNode.SelectNodes("p:名称個数情報", nsmgr)
         For Each wkNode In nodeList
             WkKikilist.Add(wkNode.SelectSingleNode("p:終段管_名称", nsmgr).InnerText)
-            DenpaList.Add(wkNode.SelectSingleNode("p:終段管_個数", nsmgr).InnerText)
+            KosuuList.Add(wkNode.SelectSingleNode("p:終段管_個数", nsmgr).InnerText)
         Next
 
         '終段管の電圧情報
-        nodeList = TaniNode.SelectNodes("p:電圧情報", nsmgr)
+        nodeList = ShudankanNode.SelectNodes("p:電圧情報", nsmgr)
         For Each wkNode In nodeList
-            TenkaBa.Add(wkNode.SelectSingleNode("p:電圧", nsmgr).InnerText)
+            DenatsuList.Add(wkNode.SelectSingleNode("p:電圧", nsmgr).InnerText)
         Next
 
         ' Names and counts are filled together and share indices; voltages are a separate list.
         ' Columns are name at 87 mm, count at 132 mm and voltage at 162 mm.
-        If WkKikilist.Count <> 0 Or TenkaBa.Count <> 0 Then
+        If WkKikilist.Count <> 0 Or DenatsuList.Count <> 0 Then
             Dim maxcnt As Integer
             text = "終段管"
-            maxcnt = Math.Max(WkKikilist.Count, TenkaBa.Count)
+            maxcnt = Math.Max(WkKikilist.Count, DenatsuList.Count)
             For i = 0 To maxcnt - 1
                 If i > WkKikilist.Count - 1 OrElse WkKikilist(i) <> "" Then
                     currentRow += 1
@@ -2635,10 +2635,10 @@ Public Class FormDLitePrinter
                     DrawLine(e, CPoint(25), linePosYTop, CPoint(85), linePosYBottom, False, False, True, True, Print)
                     If i <= WkKikilist.Count - 1 Then
                         DrawString(e, WkKikilist(i), strFont, Brushes.Black, CPoint(87), stringPosY, Print)
-                        DrawString(e, DenpaList(i) & " 個", strFont, Brushes.Black, CPoint(132), stringPosY, Print)
+                        DrawString(e, KosuuList(i) & " 個", strFont, Brushes.Black, CPoint(132), stringPosY, Print)
                     End If
-                    If i <= TenkaBa.Count - 1 Then
-                        DrawString(e, TenkaBa(i) & " V", strFont, Brushes.Black, CPoint(162), stringPosY, Print)
+                    If i <= DenatsuList.Count - 1 Then
+                        DrawString(e, DenatsuList(i) & " V", strFont, Brushes.Black, CPoint(162), stringPosY, Print)
                     End If
                     DrawLine(e, CPoint(85), linePosYTop, CPoint(190), linePosYBottom, False, False, False, True, Print)
                 End If
