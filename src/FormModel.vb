@@ -10,7 +10,7 @@ Public Class FormModel
     Private LicenseElement As XmlElement
     Private LicenseElementList As XmlNodeList
     Private LicenseNo As String
-    Private isNewLisense As Boolean = True
+    Private isNewLicense As Boolean = True
     Private Callsign As String
 
     Const ConstLicense As String = "License"
@@ -22,7 +22,7 @@ Public Class FormModel
 
     Private DataSet1 As New DataSet()
     Private DataTable1 As New DataTable(ConstUnit)
-    Private itemName() As Object = New String() {"UnitNo", ConstModel, ConstComment}
+    Private itemName() As String = {"UnitNo", ConstModel, ConstComment}
     Private colSize() As Integer = {60, 200, 250}
 
     Private Sub FormModel_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -57,7 +57,7 @@ Public Class FormModel
                 ' Only the first License whose Id matches is read; Exit For stops at it.
                 If LicenseNo = LicenseEl.GetAttribute(ConstId) Then
                     StoreLicenseElement = LicenseEl
-                    isNewLisense = False
+                    isNewLicense = False
                     Dim UnitElementList As XmlNodeList = LicenseEl.SelectNodes(ConstUnit)
                     For Each UnitEl As XmlElement In UnitElementList
                         Dim row As DataRow = DataTable1.NewRow()
@@ -107,7 +107,7 @@ Public Class FormModel
             Exit Sub
         End If
         LicenseElement = StoreLicenseElement
-        If isNewLisense Then
+        If isNewLicense Then
             ' 新規免許の場合
             LicenseElement = xmlDoc.CreateElement(ConstLicense)
             LicenseElement.SetAttribute(ConstId, LicenseNo)
