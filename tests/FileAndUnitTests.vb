@@ -1,4 +1,4 @@
-''' <summary>Jobs 2 and 6: ファイル参照 and its errors, and the units of 装置表示.</summary>
+''' <summary>ファイル参照 and its errors, and the units of 装置表示.</summary>
 Public Class FileAndUnitTests
     Implements IDisposable
 

@@ -1,4 +1,4 @@
-''' <summary>Jobs 3, 4 and 5: a typed path read on プレビュー, the form of each 手続ID, and printing.</summary>
+''' <summary>A typed path read on プレビュー, the form of each 手続ID, and printing.</summary>
 Public Class PreviewTests
     Implements IDisposable
 

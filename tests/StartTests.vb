@@ -1,4 +1,4 @@
-''' <summary>Jobs 1 and 7: the start with its lookup files and saved settings, and 終了.</summary>
+''' <summary>The start with its lookup files and saved settings, and 終了.</summary>
 Public Class StartTests
 
     <Fact>
